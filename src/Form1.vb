@@ -45,8 +45,6 @@ Partial Public Class Form1
         ' Index 0 holds the program path, so an upper bound of 2 means exactly two user arguments.
         If Parametres.GetUpperBound(0) = 2 Then
             sImageFile = Parametres(1)
-            ' A non-numeric value, or one outside 0-255, throws here, before the Try is entered.
-            nFitMode = Convert.ToByte(Parametres(2))
 
 
             Me.Cursor = Cursors.WaitCursor
@@ -57,6 +55,8 @@ Partial Public Class Form1
             sWallPaperFile = sAppPath & "wallpaper.bmp"
 
             Try
+                ' A non-numeric value, or one outside 0-255, throws here, and the Catch shows it.
+                nFitMode = Convert.ToByte(Parametres(2))
                 If File.Exists(sImageFile) Then
                     picOriginal.Image = Drawing.Image.FromFile(sImageFile)
 
@@ -82,6 +82,8 @@ Partial Public Class Form1
                             Else
                                 picOriginal.Image.Save(sWallPaperFile, ImageFormat.Bmp)
                             End If
+                        Case Else
+                            Throw New ArgumentException("RESIZEMODE must be 0 or 1")
                     End Select
 
                     ' These flags write the setting to the user profile and broadcast the change
@@ -92,6 +94,7 @@ Partial Public Class Form1
                     Me.Close()
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Me.Close()
             Finally
                 Me.Cursor = Cursors.Default
@@ -139,11 +142,12 @@ Partial Public Class Form1
             picDest.Image = b_Thumb
 
             b_Thumb = Nothing
-            thumbnail_graphics = Nothing
         Catch ex As Exception
             ' On failure picDest.Image is not replaced. The caller's Save then throws, and the
-            ' outer Catch closes the form.
+            ' outer Catch shows that too and closes the form.
             MessageBox.Show(ex.Message, "ERROR #2", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+        Finally
+            If Not thumbnail_graphics Is Nothing Then thumbnail_graphics.Dispose()
         End Try
     End Sub
 

@@ -47,11 +47,19 @@ Public Class SetWallPaperTests
         AssertSetAsWallPaper(nWidth, nHeight, 1, nWallPaperWidth, nWallPaperHeight)
     End Sub
 
-    ''' <summary>No arguments, then a file that doesn't exist: each shows its error box and writes nothing.</summary>
+    ''' <summary>No arguments, a file that doesn't exist, a file that isn't a picture, a mode that isn't a
+    ''' number, then one that isn't 0 or 1: each shows its error box and writes nothing.</summary>
     <Theory>
     <InlineData("")>
     <InlineData("missing.png 1")>
+    <InlineData("corrupt.png 1")>
+    <InlineData("picture.png x")>
+    <InlineData("picture.png 2")>
     Public Sub ErrorBoxOpensAndNothingIsWritten(ByVal sArguments As String)
+        File.WriteAllText(Path.Combine(sHome, "corrupt.png"), "not a picture")
+        Using b As New Bitmap(8, 8)
+            b.Save(Path.Combine(sHome, "picture.png"), ImageFormat.Png)
+        End Using
         Using p As Process = Start(sArguments)
             Using xdotool As Process = Process.Start("xdotool", "search --sync --name ^ERROR$ windowfocus key Return")
                 Assert.True(xdotool.WaitForExit(60000))
