@@ -113,7 +113,7 @@ Partial Public Class Form1
     Public Sub ThumbnailInFrame(ByVal nM As Byte, ByVal nFS As Integer, ByVal picSource As PictureBox, ByVal picDest As PictureBox)
         Dim b_Thumb As Bitmap
         Dim f_Proportion As Single
-        Dim thumbnail_graphics As Graphics
+        Dim thumbnail_graphics As Graphics = Nothing
 
         Try
             ' VB's "/" on two Integers gives a floating result, so a 3000x2000 source gives 1.5,
