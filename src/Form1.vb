@@ -156,11 +156,8 @@ Partial Public Class Form1
     ''' empty entries.
     ''' </summary>
     Private Shared Function ParseLine(ByVal oneLine As String) As String()
-        Dim sInput, sPattern As String
-        sPattern = "~"
-        Dim r As New System.Text.RegularExpressions.Regex(sPattern)
-        sInput = oneLine
-        Return r.Split(sInput)
+        Dim r As New System.Text.RegularExpressions.Regex("~")
+        Return r.Split(oneLine)
     End Function
 
 End Class
